@@ -23,7 +23,7 @@ namespace PKNETEncryptDecrypt
             list = (object[])certMgr.GetList(1);
 
             //choose first available certificate
-            string serialno = list[1].ToString();
+            string serialno = list[0].ToString();
 
             //create Envelope instance
             Envelope cryptoEnvelope = new EnvelopeClass();
