@@ -10,7 +10,7 @@ Module Authentication
     ''' </summary>
     Sub Main()
         
-        Dim Auth As IAuthentication
+        Dim Auth As IAuthentication = New AuthenticationClass()
         'Generate Challenge
         Dim Challenge As String = Auth.GenerateChallenge(1, "")
         Console.WriteLine("The challenge was generated")
