@@ -60,16 +60,13 @@ namespace PKNETLib
             return Encoding.UTF8.GetString(cms.ContentInfo.Content);
         }
 
-        public object Sign(object data, string signer = "")
-        {
-            var cms = new SignedCms(new ContentInfo(Encoding.UTF8.GetBytes(data.ToString())));
-            cms.ComputeSignature(new CmsSigner(Find(signer)));
-            return Convert.ToBase64String(cms.Encode());
-        }
+        public object Sign(object data, string signer = "") =>
+            AddSignature(new SignedCms(new ContentInfo(Encoding.UTF8.GetBytes(data.ToString()))), signer);
 
-        public object AddSign(object data, object signed, string signer)
+        public object AddSign(object data, object signed, string signer) => AddSignature(Decode(signed), signer);
+
+        static object AddSignature(SignedCms cms, string signer)
         {
-            var cms = Decode(signed);
             cms.ComputeSignature(new CmsSigner(Find(signer)));
             return Convert.ToBase64String(cms.Encode());
         }
