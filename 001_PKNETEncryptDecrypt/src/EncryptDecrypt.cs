@@ -17,7 +17,7 @@ namespace PKNETEncryptDecrypt
         static void Main(string[] args)
         {
             CertManager certMgr = new CertManagerClass();
-            object[] list = new object[200];
+            object[] list;
 
             //get available certificate serial numbers
             list = (object[])certMgr.GetList(1);
@@ -29,7 +29,7 @@ namespace PKNETEncryptDecrypt
             Envelope cryptoEnvelope = new EnvelopeClass();
 
             //object declarations
-            object plainText = new object();
+            object plainText;
             object cipherText;
             object decipherText;
 
@@ -44,8 +44,7 @@ namespace PKNETEncryptDecrypt
             plainText = msg;
             // Cipher takes an array of recipient serial numbers; this run uses only the one chosen
             // certificate.
-            string[] SNarr = new string[] { serialno };
-            SNarray = SNarr;
+            SNarray = new string[] { serialno };
 
             //print out plaintext
             Console.WriteLine(plainText.ToString());

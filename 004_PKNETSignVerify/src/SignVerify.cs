@@ -12,19 +12,18 @@ namespace PKNETSignVerify
         static void Main(string[] args)
         {
             PKNETLib.Envelope objEnv = new PKNETLib.EnvelopeClass();
-            object objIn = new object();
+            object objIn;
             string strText = "This is a sample text illustrating singing";
             objIn = strText;
 
             //Create the signed envelope.
-            object objEnvIn = new object();
-            objEnvIn = objEnv.Sign(objIn, "");
+            object objEnvIn = objEnv.Sign(objIn, "");
             
             //Add another signature into the enevelope.
             objEnvIn = objEnv.AddSign(null, objEnvIn, "");
             
             //Verify the content
-            PKNETLib.VerifyInfo pinfo = new PKNETLib.VerifyInfoClass();
+            PKNETLib.VerifyInfo pinfo;
             // Verify returns a plain object, so it is cast to VerifyInfo before the signer count
             // can be read.
             pinfo = (PKNETLib.VerifyInfo)objEnv.Verify(null, objEnvIn);
