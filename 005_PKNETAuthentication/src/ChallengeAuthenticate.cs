@@ -14,15 +14,14 @@ namespace PKNETAuthentication
         {
 
             Authentication Auth = new AuthenticationClass();
-            String ChallengeResponse = String.Empty;
-            ChallengeResponse = Auth.GenerateChallenge(1, "").ToString();
-            Console.Write(ChallengeResponse);
+            String Challenge = Auth.GenerateChallenge(1, "").ToString();
+            Console.Write(Challenge);
 
-            ResponseInfo ResponseInfo = null;
+            ResponseInfo ResponseInfo;
 
             // The cast throws InvalidCastException if SignChallenge returns anything other than a
             // ResponseInfo.
-            ResponseInfo = (ResponseInfo)Auth.SignChallenge(ChallengeResponse, "");
+            ResponseInfo = (ResponseInfo)Auth.SignChallenge(Challenge, "");
 
             object ChallengeReply = ResponseInfo.GetResponse();
 
