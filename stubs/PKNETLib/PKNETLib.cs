@@ -75,7 +75,7 @@ namespace PKNETLib
         {
             var cms = Decode(signed);
             cms.CheckSignature(true);
-            return new VerifyInfoClass { cms = cms };
+            return new VerifyInfo { cms = cms };
         }
 
         static SignedCms Decode(object signed)
@@ -98,8 +98,6 @@ namespace PKNETLib
 
         public Signer GetSigner(int index) => new Signer { cert = cms.SignerInfos[index].Certificate };
     }
-
-    public class VerifyInfoClass : VerifyInfo { }
 
     public class Signer
     {
